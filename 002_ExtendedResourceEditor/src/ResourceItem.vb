@@ -1,0 +1,16 @@
+Public Class ResourceItem
+    Public Name As String
+    Public Comment As String
+    Public Value As Object
+    Public Locked As Boolean
+    Public LockedReason As LockedReason
+
+    ''' <summary>
+    ''' Value is an Object, so emptiness is judged by Main.ValueNullOrEmpty.
+    ''' </summary>
+    Public ReadOnly Property ValueEmpty() As Boolean
+        Get
+            Return Main.ValueNullOrEmpty(Value)
+        End Get
+    End Property
+End Class
