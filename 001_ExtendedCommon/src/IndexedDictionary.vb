@@ -16,8 +16,8 @@ Public Class IndexedDictionary(Of TKey, TValue)
     End Sub
 
     Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue) Implements IIndexedDictionary(Of TKey, TValue).Add
-        List.Add(key)
         Dictionary.Add(key, value)
+        List.Add(key)
     End Sub
 
     Public Sub Clear() Implements System.Collections.Generic.ICollection(Of System.Collections.Generic.KeyValuePair(Of TKey, TValue)).Clear

@@ -10,6 +10,7 @@ Imports System.Runtime.Serialization
 ''' </summary>
 ''' <typeparam name="TKey"></typeparam>
 ''' <typeparam name="TValue"></typeparam>
+<Serializable()>
 <XmlRoot("dictionary")>
 Public Class SerializableDictionary(Of TKey, TValue)
     Inherits Dictionary(Of TKey, TValue)

@@ -6,11 +6,11 @@ Public Class ResourceItem
     Public LockedReason As LockedReason
 
     ''' <summary>
-    ''' Value is an Object, so emptiness is judged by Main.ValueNullOrEmpty.
+    ''' Value is an Object, so emptiness is judged by MainForm.ValueNullOrEmpty.
     ''' </summary>
     Public ReadOnly Property ValueEmpty() As Boolean
         Get
-            Return Main.ValueNullOrEmpty(Value)
+            Return MainForm.ValueNullOrEmpty(Value)
         End Get
     End Property
 End Class

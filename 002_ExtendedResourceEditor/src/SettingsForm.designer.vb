@@ -25,6 +25,7 @@ Partial Class SettingsForm
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.OK_Button = New System.Windows.Forms.Button()
         Me.Cancel_Button = New System.Windows.Forms.Button()
+        Me.SettingsGrid = New System.Windows.Forms.PropertyGrid()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -62,6 +63,16 @@ Partial Class SettingsForm
         Me.Cancel_Button.TabIndex = 1
         Me.Cancel_Button.Text = "Cancel"
         '
+        'SettingsGrid
+        '
+        Me.SettingsGrid.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.SettingsGrid.Location = New System.Drawing.Point(12, 12)
+        Me.SettingsGrid.Name = "SettingsGrid"
+        Me.SettingsGrid.Size = New System.Drawing.Size(392, 239)
+        Me.SettingsGrid.TabIndex = 1
+        '
         'SettingsForm
         '
         Me.AcceptButton = Me.OK_Button
@@ -69,6 +80,7 @@ Partial Class SettingsForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(416, 298)
+        Me.Controls.Add(Me.SettingsGrid)
         Me.Controls.Add(Me.TableLayoutPanel1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
@@ -84,4 +96,5 @@ Partial Class SettingsForm
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents OK_Button As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents SettingsGrid As System.Windows.Forms.PropertyGrid
 End Class

@@ -43,7 +43,7 @@ Namespace My.Resources
         End Property
         
         '<summary>
-        '  Looks up a localized string similar to after.
+        '  Looks up a localized string similar to Day after tomorrow.
         '</summary>
         Friend ReadOnly Property VerbalDate_DayAfter() As String
             Get
@@ -52,7 +52,7 @@ Namespace My.Resources
         End Property
         
         '<summary>
-        '  Looks up a localized string similar to before.
+        '  Looks up a localized string similar to Day before yesterday.
         '</summary>
         Friend ReadOnly Property VerbalDate_DayBefore() As String
             Get
@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         
         '<summary>
-        '  Looks up a localized string similar to {0} {1} at {2}.
+        '  Looks up a localized string similar to at.
         '</summary>
         Friend ReadOnly Property VerbalDate_TimeAt() As String
             Get
@@ -97,7 +97,7 @@ Namespace My.Resources
         End Property
         
         '<summary>
-        '  Looks up a localized string similar to Tommorow.
+        '  Looks up a localized string similar to Tomorrow.
         '</summary>
         Friend ReadOnly Property VerbalDate_Tommorow() As String
             Get
