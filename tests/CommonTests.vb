@@ -55,6 +55,12 @@ Public Class CommonTests
         Assert.Equal(1, typed("one"))
         Dim untyped As Object = Serialization.Deserialize(Serialization.SerializeBinary(CObj(items)))
         Assert.Equal(1, CType(untyped, SerializableDictionary(Of String, Integer))("one"))
+        ' Both overloads return just the bytes the formatter wrote.
+        Dim written As New IO.MemoryStream
+        Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        formatter.Serialize(written, items)
+        Assert.Equal(written.ToArray(), Serialization.SerializeBinary(items))
+        Assert.Equal(written.ToArray(), Serialization.SerializeBinary(CObj(items)))
 
         Dim text As String = Serialization.Serialize(CObj(New List(Of String) From {"a"}))
         Assert.Equal("a", CType(Serialization.Deserialize(text, GetType(List(Of String))), List(Of String))(0))

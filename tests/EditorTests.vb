@@ -146,6 +146,10 @@ Public Class EditorTests
 
             form.RemoveCulture()
             Assert.False(form.Bundle.CultureExists("fr-FR"))
+            ' A removed culture can be added back before the save.
+            Assert.Null(form.AddCulture("fr-FR"))
+            Assert.True(form.Bundle.CultureExists("fr-FR"))
+            form.RemoveCulture()
             Assert.Equal(1, form.CultureComboBox.Items.Count)
             form.SaveBundle()
             Assert.False(File.Exists(frenchFile))

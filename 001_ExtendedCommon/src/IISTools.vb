@@ -50,6 +50,7 @@ Public Class IISTools
             If String.Compare(child.Name, AppName, True) = 0 Then
                 Return child
             End If
+            child.Dispose()
         Next
         Return Nothing
     End Function
@@ -89,6 +90,7 @@ Public Class IISTools
             'ISS 4 should update any existing data or create a new metabase entry if the same data wasnt there
             If Vdir Is Nothing Then
                 Vdir = IISAdmin.Children.Add(Configuration.AppName, "IIsWebVirtualDir")
+                DirectoryCreated = True
             End If
             ' Each property is written at index 0, replacing any single value already stored.
             Vdir.Properties("Path")(0) = Configuration.PhysicalPath
@@ -115,7 +117,6 @@ Public Class IISTools
                 ' The enum number is passed as is, e.g. Pooled goes as 2.
                 Vdir.Invoke("AppCreate2", New Object() {CInt(Configuration.AppProtection)})
             End If
-            DirectoryCreated = True
         Catch ex As Exception
             ' Cleanup errors are swallowed so the exception that caused the rollback is the one
             ' rethrown.

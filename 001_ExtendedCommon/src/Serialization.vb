@@ -41,7 +41,7 @@ Public NotInheritable Class Serialization
 
     Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
     formatter.Serialize(ms, obj)
-    Return ms.GetBuffer
+    Return ms.ToArray
   End Function
 
   Public Shared Function Deserialize(Of t)(ByVal serializedObject As String) As t
@@ -102,7 +102,7 @@ Public NotInheritable Class Serialization
     Dim ms As New IO.MemoryStream
     Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
     formatter.Serialize(ms, obj)
-    Return ms.GetBuffer
+    Return ms.ToArray
   End Function
 
   Public Shared Function Deserialize(ByVal serializedObject As String, ByVal type As Type) As Object

@@ -17,7 +17,8 @@ Public Class ResourceBundle
         Dim newSet As New ResourceSet
         newSet.Culture = key
         newSet.Status = ResourceSetStatus.New
-        Add(key, newSet)
+        ' A set that was removed but not yet saved still holds the key, so it is replaced.
+        If ContainsKey(key) Then Item(key) = newSet Else Add(key, newSet)
         Return newSet
     End Function
 End Class
