@@ -45,7 +45,6 @@ Public Class IISTools
     ''' Returns the first child whose name matches AppName ignoring case, or Nothing when none does.
     ''' </summary>
     Public Function VirtualDirGetEntry(ByVal AppName As String) As DirectoryEntry
-        Dim dir As DirectoryEntry = Nothing
         For Each child As DirectoryEntry In IISAdmin.Children
             If String.Compare(child.Name, AppName, True) = 0 Then
                 Return child

@@ -108,10 +108,10 @@ Public Class IndexedDictionary(Of TKey, TValue)
     Public Function GetEnumerator() As System.Collections.Generic.IEnumerator(Of System.Collections.Generic.KeyValuePair(Of TKey, TValue)) Implements System.Collections.Generic.IEnumerable(Of System.Collections.Generic.KeyValuePair(Of TKey, TValue)).GetEnumerator
         ' Enumeration also follows the dictionary's order, not the List positions used by the
         ' index members.
-        Return CType(Dictionary.GetEnumerator(), System.Collections.Generic.IEnumerator(Of System.Collections.Generic.KeyValuePair(Of TKey, TValue)))
+        Return Dictionary.GetEnumerator()
     End Function
 
     Public Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return CType(Dictionary.GetEnumerator(), System.Collections.IEnumerator)
+        Return Dictionary.GetEnumerator()
     End Function
 End Class
